@@ -12,7 +12,7 @@ using System.Threading;
 namespace c1
 {
     [StandardModule]
-    internal sealed partial class cerun402
+    public sealed partial class cerun402
     {
         public static object Power;
         public static object PowerT;
@@ -138,9 +138,9 @@ namespace c1
 
         public static object apath()
         {
-            // CodeBase is the directory of the running assembly; a trailing backslash is added
-            // below so callers can append a file name directly.
-            string directoryName = Path.GetDirectoryName(Assembly.GetExecutingAssembly().GetName().CodeBase);
+            // Location is the running assembly's file, so this is its folder; a trailing backslash
+            // is added below so callers can append a file name directly.
+            string directoryName = Path.GetDirectoryName(Assembly.GetExecutingAssembly().Location);
             object result;
             // Strings.Mid with start = length returns the last character; an empty directory name
             // gives an empty string and so also gets a backslash appended.

@@ -346,8 +346,8 @@ Module Module1
             d9 = GetMin2()
             univit.Text = termine(d9, 1)
             univit.SubItems.Add(termine(d9, 2))
-            univit.SubItems.Add(termine(d9, 3))
-            univit.SubItems.Add(termine(d9, 4))
+            univit.SubItems.Add(CStr(termine(d9, 3)))
+            univit.SubItems.Add(CStr(termine(d9, 4)))
             univit.SubItems.Add(termine(d9, 5))
             univit.ImageIndex = termine(d9, 6)
 

@@ -5,7 +5,7 @@ Imports System.Runtime.InteropServices
 Imports System.IO
 Imports System.Reflection
 '#############################################################################################
-Module cerun402
+Public Module cerun402
     Public Power As Object
     Public Pfad As Object
     Public Sprache As Object
@@ -241,9 +241,10 @@ Module cerun402
         End If
     End Sub
     Public Function apath()
-        ' The result always ends with a backslash, so callers append file names directly, as in
-        ' Pfad & "c1.exe".
-        Dim l = System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly.GetName.CodeBase)
+        ' The folder of the running assembly's file (Location; CodeBase is a file: address under
+        ' Mono). The result always ends with a backslash, so callers append file names directly, as
+        ' in Pfad & "c1.exe".
+        Dim l = System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly.Location)
         Dim c = Mid(l, Len(l))
         If c <> "\" Then
             apath = l & "\"
