@@ -142,17 +142,14 @@ Module Module1
         ' Filler rows are appended after the appointment rows, starting at index MX + 1.
         Z1 = MX
 
-        ' With 0 or 1 entries, this still lets the gap loop run once.
-        If MX <= 1 Then MX = 2
         Dim u3 As Object
-        For d9 = 1 To MX - 1
-            Z3 = CInt(Mid(termine(d9, 7), 1, 2))
-            Z4 = CInt(Mid(termine(d9 + 1, 7), 1, 2))
-            ' On the last pair, the next day is pushed to TT + 1 so the month is filled through
-            ' day TT.
-            If d9 = MX - 1 And Z4 < TT Then Z4 = TT + 1
-            ' If the first row is not day 1, filling starts from day 1.
-            If d9 = 1 And Z3 <> 1 Then Z3 = 0
+        ' Rows 0 and MX + 1 are empty and read as day 0, so the pairs run from before day 1 to
+        ' after the last row, whose next day is pushed to TT + 1 so the month is filled through
+        ' day TT.
+        For d9 = 0 To MX
+            Z3 = Val(Mid(termine(d9, 7), 1, 2))
+            Z4 = Val(Mid(termine(d9 + 1, 7), 1, 2))
+            If d9 = MX Then Z4 = TT + 1
             If Z4 > Z3 + 1 Then
                 ' Fills the days strictly between Z3 and Z4. For Z3 = 3 and Z4 = 6, rows are added
                 ' for days 4 and 5.
@@ -319,13 +316,11 @@ Module Module1
 
         Z1 = MX
 
-        If MX <= 1 Then MX = 2
         Dim u3 As Object
-        For d9 = 1 To MX - 1
-            Z3 = CInt(Mid(termine(d9, 7), 1, 2))
-            Z4 = CInt(Mid(termine(d9 + 1, 7), 1, 2))
-            If d9 = MX - 1 And Z4 < TT Then Z4 = TT + 1
-            If d9 = 1 And Z3 <> 1 Then Z3 = 0
+        For d9 = 0 To MX
+            Z3 = Val(Mid(termine(d9, 7), 1, 2))
+            Z4 = Val(Mid(termine(d9 + 1, 7), 1, 2))
+            If d9 = MX Then Z4 = TT + 1
             If Z4 > Z3 + 1 Then
                 For u3 = Z3 To Z4 - 2
                     Z1 = Z1 + 1
