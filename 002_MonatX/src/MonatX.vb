@@ -407,7 +407,6 @@ Public Class MonatX
     Private Sub cmenuItem1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
         Dim t
         t = e.GetType.BaseType.FullName
-        MsgBox(t)
         Dim a, xw, tg, x
         Power = False
         xw = Day(DateAdd(DateInterval.Day, -1, DateSerial(Jahr, Monat + 1, 1)))
@@ -421,6 +420,9 @@ Public Class MonatX
             End If
         Next
         If a = 0 Then Exit Sub
+        ' The box comes once the focused day is found, since closing it need not give the focus
+        ' back to that day's list.
+        MsgBox(t)
         tg = DateSerial(Jahr, Monat, a)
         Call pOutlook.setNeu(1, tg)
         Power = True
