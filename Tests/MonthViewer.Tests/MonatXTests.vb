@@ -20,6 +20,8 @@ Public Class MonatXTests
                   "2	" & first.AddDays(2).ToString("yyyy-MM-dd") & " 14:00	" & first.AddDays(2).ToString("yyyy-MM-dd") & " 15:00	Dentist	Private	False	NoRecurrence"})
         Threading.Thread.CurrentThread.CurrentCulture = New CultureInfo(culture)
         Environment.SetEnvironmentVariable("LC_ALL", "de_DE.UTF-8")
+        ' As in a new process, no layout runs before the form has loaded.
+        Power = False
         form = New MonatX.MonatX
         form.Show()
         Pump(300)
