@@ -321,6 +321,7 @@ Partial Class Form1
         Me.ToolBar1.Buttons.Add(Me.ToolBarButton2)
         Me.ToolBar1.Buttons.Add(Me.ToolBarButton3)
         Me.ToolBar1.Buttons.Add(Me.ToolBarButton4)
+        Me.ToolBar1.Dock = System.Windows.Forms.DockStyle.Bottom
         '
         'ToolBarButton1
         '

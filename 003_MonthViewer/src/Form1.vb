@@ -194,6 +194,8 @@ Public Class Form1
         ' than 320 pixels, the list and grid extend one pixel past each edge and the buttons shift
         ' right by one.
         Panel2.Left = (Me.Width - Panel2.Width) / 2
+        ' On the device the form ends above the menu bar that holds the toolbar; here the menu is
+        ' outside the client area and the toolbar docks at its bottom, so the list ends above it.
 
         Dim plus As Object
         Select Case Screen.PrimaryScreen.WorkingArea.Width
@@ -201,21 +203,21 @@ Public Class Form1
                 ListView1.Left = 0
                 ListView1.Top = 0
                 ListView1.Width = Me.Width
-                ListView1.Height = Me.Height - Label1.Height
+                ListView1.Height = Me.ClientSize.Height - ToolBar1.Height - Label1.Height
                 C1FlexGrid1.Left = 0
                 C1FlexGrid1.Top = 0
                 C1FlexGrid1.Width = Me.Width
-                C1FlexGrid1.Height = Me.Height - Label1.Height
+                C1FlexGrid1.Height = Me.ClientSize.Height - ToolBar1.Height - Label1.Height
                 plus = 0
             Case Else
                 ListView1.Left = -1
                 ListView1.Top = 0
                 ListView1.Width = Me.Width + 2
-                ListView1.Height = Me.Height - Label1.Height + 2
+                ListView1.Height = Me.ClientSize.Height - ToolBar1.Height - Label1.Height + 2
                 C1FlexGrid1.Left = -1
                 C1FlexGrid1.Top = 0
                 C1FlexGrid1.Width = Me.Width + 2
-                C1FlexGrid1.Height = Me.Height - Label1.Height + 2
+                C1FlexGrid1.Height = Me.ClientSize.Height - ToolBar1.Height - Label1.Height + 2
                 plus = 1
         End Select
 
