@@ -104,6 +104,22 @@ Public Class RuleTests
     End Sub
 
     <Fact>
+    Public Sub WithATallMenuBarOpenGoesToOidExeThroughOidIni()
+        form = OpenMonthViewer()
+        readCalendar(form.ListView1, form.Label1)
+        Dim sip = Microsoft.Win32.Registry.CurrentUser.CreateSubKey("ControlPanel\Sip")
+        Try
+            sip.SetValue("MenuBarHeight", 30, Microsoft.Win32.RegistryValueKind.DWord)
+            form.ListView1.Items(1).Selected = True
+            Assert.Contains("oid.exe", NativeErrors(Sub() form.ListView1.ContextMenu.MenuItems(1).PerformClick()))
+            Assert.Equal({"open", "3"}, File.ReadAllLines(apath() & "oid.ini"))
+        Finally
+            Microsoft.Win32.Registry.CurrentUser.DeleteSubKeyTree("ControlPanel\Sip")
+        End Try
+        Assert.False(vga())
+    End Sub
+
+    <Fact>
     Public Sub WeekdayNameBNamesSundayToSaturdayInBothLanguagesAndNothingElse()
         Sprache = 0
         Assert.Equal({"Sonntag", "Montag", "Samstag"}, {WeekdayNameB(1), WeekdayNameB(2), WeekdayNameB(7)})
