@@ -14,8 +14,6 @@ Namespace InTheHand.PocketOutlook
 
     Public Enum ItemType
         Appointment = 1
-        Contact = 2
-        Task = 3
     End Enum
 
     Public Enum Folders
