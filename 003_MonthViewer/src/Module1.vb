@@ -118,9 +118,8 @@ Module Module1
                 termine(MX, 5) = myAppointment.Oid
 
 
-                ' Sort key layout is day, hour, minute at two characters each, e.g. 050930. The
-                ' gap pass reads the first two characters as the day, and GetMin2 caps the key at
-                ' 312359.
+                ' Sort key layout is day, hour, minute at two characters each, e.g. 050930, so the
+                ' highest is 312359. The gap pass reads the first two characters as the day.
                 termine(MX, 7) = lenX(CStr(Day(D2))) & lenX(CStr(Hour(Z2))) & lenX(CStr(Minute(Z2)))
                 ' The bar keeps its existing maximum until there are more than 100 rows.
                 If MX > 100 Then PX.Maximum = MX + 1
@@ -353,13 +352,13 @@ Module Module1
     ''' <summary>
     ''' Returns the unused row with the smallest key among rows maxx down to 1, and marks it as
     ''' used. The scan runs downward and only a strictly smaller key replaces the current pick, so
-    ''' on ties the highest index wins. If no unused key is below 312359, hh stays 0 and the empty
-    ''' row 0 is returned.
+    ''' on ties the highest index wins. The minimum starts above every key; if no unused row is
+    ''' left, hh stays 0 and the empty row 0 is returned.
     ''' </summary>
     Function GetMin2()
         On Error Resume Next
         Dim u3 As Object
-        Dim Z1 As Integer = "312359"
+        Dim Z1 As Integer = Integer.MaxValue
         Dim hh As Integer
         For u3 = maxx To 1 Step -1
 

@@ -35,8 +35,9 @@ Public Class RuleTests
         termine(1, 7) = "150900"
         termine(2, 7) = "030000"
         termine(3, 7) = "150900"
-        maxx = 3
-        Assert.Equal({2, 3, 1, 0}, Enumerable.Range(1, 4).Select(Function(i) CInt(GetMin2())))
+        termine(4, 7) = "312359"
+        maxx = 4
+        Assert.Equal({2, 3, 1, 4, 0}, Enumerable.Range(1, 5).Select(Function(i) CInt(GetMin2())))
     End Sub
 
     <Fact>
