@@ -459,6 +459,7 @@ Partial Class Form1
         Me.ListView1.FullRowSelect = True
         Me.ListView1.LargeImageList = Me.ImageList1
         Me.ListView1.Location = New System.Drawing.Point(260, 0)
+        Me.ListView1.MultiSelect = False
         Me.ListView1.Size = New System.Drawing.Size(240, 252)
         Me.ListView1.SmallImageList = Me.ImageList1
         Me.ListView1.View = System.Windows.Forms.View.Details

@@ -543,7 +543,8 @@ Public Class Form1
                 If mode = False Then
 
                     ' The search resumes after the last hit held in anfang, so repeating it finds
-                    ' the next match. It starts over once anfang reaches the last row.
+                    ' the next match. It starts over once anfang reaches the last row, or after a
+                    ' pass that found nothing.
                     If anfang >= ListView1.Items.Count - 1 Then anfang = 0
                     mouse(11)
                     For n = anfang To ListView1.Items.Count - 1
@@ -562,6 +563,7 @@ Public Class Form1
                         End If
 
                     Next
+                    If n = ListView1.Items.Count Then anfang = 0
 
                 End If
                 If mode = True Then
@@ -580,6 +582,7 @@ Public Class Form1
                             Exit For
                         End If
                     Next
+                    If n = CF1.Rows.Count Then anfang = 1
 
                 End If
                 Howie.Play("Windows\alarm3.wav")
@@ -768,6 +771,7 @@ Public Class Form1
                     Exit For
                 End If
             Next
+            If n = ListView1.Items.Count Then anfang = 0
         End If
         If mode = True Then
             If anfang >= CF1.Rows.Count - 1 Then anfang = 1
@@ -783,6 +787,7 @@ Public Class Form1
                     Exit For
                 End If
             Next
+            If n = CF1.Rows.Count Then anfang = 1
         End If
         Howie.Play("Windows\alarm3.wav")
         mouse(0)

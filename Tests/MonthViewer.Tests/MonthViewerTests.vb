@@ -149,12 +149,15 @@ Public Class MonthViewerTests
     Public Sub MV10_SearchSelectsTheNextRowWhoseSubjectHoldsTheText()
         form = OpenMonthViewer()
         readCalendar(form.ListView1, form.Label1)
+        ' Menu and toolbar take turns: four hits, a pass that finds nothing, then the first again.
+        Dim found As New List(Of String)
         Using New Answer("OK", "CHOIR")
-            form.MenuItem15.PerformClick()
-            Assert.Equal("7|18:00-19:00|Choir|6", Rows(form)(form.ListView1.SelectedIndices(0)))
-            Handler(form, "ToolBar1_ButtonClick", New ToolBarButtonClickEventArgs(form.ToolBarButton2))
+            For pass = 0 To 10
+                If pass Mod 2 = 0 Then form.MenuItem15.PerformClick() Else Handler(form, "ToolBar1_ButtonClick", New ToolBarButtonClickEventArgs(form.ToolBarButton2))
+                found.Add(String.Join(" ", form.ListView1.SelectedIndices.Cast(Of Integer)().Select(Function(i) Rows(form)(i).Split("|"c)(0))))
+            Next
         End Using
-        Assert.Equal("14|18:00-19:00|Choir|6", Rows(form)(form.ListView1.SelectedIndices(1)))
+        Assert.Equal({"7", "14", "21", "28", "28", "7", "14", "21", "28", "28", "7"}, found)
     End Sub
 
     <Fact>

@@ -41,15 +41,21 @@ Public Class RuleTests
     End Sub
 
     <Fact>
-    Public Sub GridSearchMovesTheCurrentRowAndOpenActsOnIt()
+    Public Sub GridSearchMovesTheCurrentRowStartsOverAfterAPassWithoutHitAndOpenActsOnIt()
         form = OpenMonthViewer()
         form.MenuItem12.PerformClick()
+        Dim grid = form.C1FlexGrid1
+        Dim found As New List(Of String)
         Using New Answer("OK", "lunch")
-            form.MenuItem15.PerformClick()
+            ' A pass from the row after Lunch finds nothing and leaves the row; the next finds Lunch.
+            For Each toolbar In {False, True, True, False, False}
+                grid.Row = 2
+                If toolbar Then Handler(form, "ToolBar1_ButtonClick", New ToolBarButtonClickEventArgs(form.ToolBarButton2)) Else form.MenuItem15.PerformClick()
+                found.Add(CStr(grid(grid.Row, 3)))
+            Next
         End Using
-        Assert.Equal("Lunch", form.C1FlexGrid1(form.C1FlexGrid1.Row, 3))
-        form.C1FlexGrid1.Row = 2
-        Assert.StartsWith("Appointment: Dentist, ", Output(Sub() form.C1FlexGrid1.ContextMenu.MenuItems(1).PerformClick()))
+        Assert.Equal({"Lunch", "Dentist", "Lunch", "Dentist", "Lunch"}, found)
+        Assert.StartsWith("Appointment: Lunch, ", Output(Sub() grid.ContextMenu.MenuItems(1).PerformClick()))
     End Sub
 
     <Fact>
