@@ -922,7 +922,8 @@ Public Class Form1
 
     ''' <summary>
     ''' Polls the registry every second. The Refresh flag is reset to 0 before reloading, so each
-    ''' request is handled once.
+    ''' request is handled once. The key is closed at the end, so the next tick reads what other
+    ''' programs wrote in between.
     ''' </summary>
     Private Sub Timer2_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Timer2.Tick
         Dim Reg As RegistryKey
@@ -950,6 +951,7 @@ Public Class Form1
             If mode = True Then readCalendar2(Label1)
             readcat3()
         End If
+        Reg.Close()
 
 
     End Sub

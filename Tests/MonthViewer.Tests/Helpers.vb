@@ -78,6 +78,8 @@ Friend Module Helpers
         ff = Nothing
         such = Nothing
         Dim form As New Form1
+        ' The timer is not among the form's components; it stops with the form, as with its process.
+        AddHandler form.Disposed, Sub() form.Timer2.Dispose()
         Using If(notice, New Answer("OK"))
             form.Show()
             Pump(900)

@@ -13,6 +13,15 @@ Public Class MonthViewerTests
         End Get
     End Property
 
+    ''' <summary>Reads a value of Month Viewer's key, after writing it where one is given, and closes
+    ''' the key again, as another program does.</summary>
+    Private Function WeekPlanner(ByVal name As String, Optional ByVal value As Object = Nothing) As Object
+        Using key = Registry.LocalMachine.OpenSubKey("Software\Telvotra\WeekPlanner", True)
+            If value IsNot Nothing Then key.SetValue(name, value)
+            Return key.GetValue(name)
+        End Using
+    End Function
+
     Public Sub Dispose() Implements IDisposable.Dispose
         If form IsNot Nothing Then form.Dispose()
         File.Delete(ini)
@@ -30,7 +39,7 @@ Public Class MonthViewerTests
         Assert.Equal("Work", cat)
         Assert.Matches("^\w+, " & Year(Now) & ": \d+ Entries$", form.Label1.Text)
         Assert.Equal("*.*", form.ComboBox1.Items(0))
-        Assert.Equal(0, InTheHand.Win32.Registry.LocalMachine.OpenSubKey("Software\Telvotra\WeekPlanner", False).GetValue("Refresh"))
+        Assert.Equal(0, WeekPlanner("Refresh"))
     End Sub
 
     <Fact>
@@ -74,12 +83,11 @@ Public Class MonthViewerTests
             KX.Button2.PerformClick()
             Assert.Equal("Dies ist eine Demoversion, es sind nicht alle Funktionen verfügbar.", answer.Texts.Last())
         End Using
-        Dim key = Registry.LocalMachine.OpenSubKey("Software\Telvotra\WeekPlanner", True)
-        key.SetValue("Jahrx", 1, RegistryValueKind.DWord)
-        key.SetValue("Datum", "01.03.2027")
+        WeekPlanner("Jahrx", 1)
+        WeekPlanner("Datum", "01.03.2027")
         Handler(form, "Timer2_Tick")
         Assert.Equal(12, Monat)
-        key.SetValue("Jahrx", 0, RegistryValueKind.DWord)
+        WeekPlanner("Jahrx", 0)
     End Sub
 
     <Fact>
@@ -230,10 +238,12 @@ Public Class MonthViewerTests
         form.MenuItem5.PerformClick()
         Assert.Contains("3|08:00-09:00|Added|20", Rows(form))
         File.AppendAllLines(Environment.GetEnvironmentVariable("POCKETOUTLOOK_CALENDAR"), {"21	2026-12-04 08:00	2026-12-04 09:00	Pushed	Work	False	NoRecurrence"})
-        Dim key = Registry.LocalMachine.OpenSubKey("Software\Telvotra\WeekPlanner", True)
-        key.SetValue("Refresh", 1, RegistryValueKind.DWord)
+        ' Once Timer2 has ticked, another program sets Refresh in Mono's registry file of the key.
+        Pump(1100)
+        Dim store = If(Environment.GetEnvironmentVariable("MONO_REGISTRY_PATH"), Path.Combine(Path.GetDirectoryName(Runtime.InteropServices.RuntimeEnvironment.SystemConfigurationFile), "..", "registry"))
+        File.WriteAllText(Path.Combine(store, "LocalMachine", "software", "telvotra", "weekplanner", "values.xml"), "<values><value name=""Refresh"" type=""int"">1</value></values>")
         Pump(2000)
         Assert.Contains("4|08:00-09:00|Pushed|21", Rows(form))
-        Assert.Equal(0, key.GetValue("Refresh"))
+        Assert.Equal(0, WeekPlanner("Refresh"))
     End Sub
 End Class
