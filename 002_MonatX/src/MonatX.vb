@@ -314,7 +314,7 @@ Public Class MonatX
     End Sub
 
     Public Sub lesenSchrift()
-        ' A missing or unreadable file leaves schrift unchanged. Only values 4 to 7 tick a
+        ' A missing or unreadable file gives size 7, as in Month Viewer. Only values 4 to 7 tick a
         ' menu item.
         On Error Resume Next
         Pfad = apath()
@@ -322,6 +322,7 @@ Public Class MonatX
         reader = File.OpenText(Pfad & "month font.ini")
         schrift = reader.ReadLine
         reader.Close()
+        If schrift = "" Then schrift = 7
         Select Case schrift
             Case 4
                 MenuItem3.Checked = True

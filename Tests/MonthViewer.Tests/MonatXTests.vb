@@ -20,8 +20,9 @@ Public Class MonatXTests
                   "2	" & first.AddDays(2).ToString("yyyy-MM-dd") & " 14:00	" & first.AddDays(2).ToString("yyyy-MM-dd") & " 15:00	Dentist	Private	False	NoRecurrence"})
         Threading.Thread.CurrentThread.CurrentCulture = New CultureInfo(culture)
         Environment.SetEnvironmentVariable("LC_ALL", "de_DE.UTF-8")
-        ' As in a new process, no layout runs before the form has loaded.
+        ' As in a new process, no layout runs before the form has loaded and no size is read.
         Power = False
+        schrift = Nothing
         form = New MonatX.MonatX
         form.Show()
         Pump(300)
@@ -40,6 +41,13 @@ Public Class MonatXTests
 
     <Fact>
     Public Sub MX1_StartLaysOutThisMonthWithEachAppointmentUnderItsDay()
+        ' The first start, with no "month font.ini", takes size 7 and saves it.
+        File.Delete(fontIni)
+        Open()
+        Assert.True(form.MenuItem6.Checked)
+        Assert.Equal(7.0F, lz(1).Font.Size)
+        Assert.Equal("7", File.ReadAllLines(fontIni)(0))
+        form.Dispose()
         File.WriteAllText(fontIni, "5" & vbLf)
         Open()
         Assert.Equal(MonthName(Month(Now)) & " " & Year(Now), form.Text)
