@@ -87,6 +87,7 @@ Public Class MonatX
         lBreit = (Me.Width / 7)
         gz = (Screen.PrimaryScreen.WorkingArea.Height / 5) - 7
         wc = CultureInfo.CurrentCulture.DateTimeFormat.FirstDayOfWeek
+        first = (wc = DayOfWeek.Monday)
         ' Weekday with 1 gives Sunday=1 … Saturday=7. Sunday is moved to 8 so that, in a
         ' Monday-first week, a month starting on Sunday goes in the last column (KnS reaches
         ' c-1 = 7 at column 6).
@@ -102,10 +103,8 @@ Public Class MonatX
         tUn = DateSerial(Jahr, Monat, tg)
 
         ZohT = WocheX(tUn) - WocheX(der)
-        ' January always gets six rows, or five rows in a Sunday-first week, whatever WocheX
-        ' returns.
+        ' January always gets six rows, whatever WocheX returns.
         If Monat = 1 Then ZohT = 5
-        If (Monat = 1 And wc = 0) Then ZohT = 4
         ' In a Sunday-first week, a month starting on Sunday has c = 8+1 = 9 at this point.
         ' Setting it to 0 lets day 1 start in the first cell; any other start day keeps c+1,
         ' e.g. a Monday gives 3 and column 1.
@@ -409,7 +408,6 @@ Public Class MonatX
         Dim t
         t = e.GetType.BaseType.FullName
         Dim a, xw, tg, x
-        Power = False
         xw = Day(DateAdd(DateInterval.Day, -1, DateSerial(Jahr, Monat + 1, 1)))
         a = 0
 
@@ -432,7 +430,6 @@ Public Class MonatX
     End Sub
 
     Private Sub cmenuItem2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
-        Power = False
         Dim a, xw, t, it, x
         xw = Day(DateAdd(DateInterval.Day, -1, DateSerial(Jahr, Monat + 1, 1)))
         a = 0
@@ -466,7 +463,6 @@ Public Class MonatX
 
     Private Sub cmenuItem3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
         Dim a, b, xw, t, tx, it, x
-        Power = False
         xw = Day(DateAdd(DateInterval.Day, -1, DateSerial(Jahr, Monat + 1, 1)))
         a = 0
         For x = 1 To xw

@@ -107,7 +107,7 @@ Public Class MonatXTests
     End Sub
 
     <Fact>
-    Public Sub MX6_DeleteAsksAndOnYesRemovesTheAppointment()
+    Public Sub MX6_DeleteAsksAndOnYesRemovesTheAppointmentAndOnNoStillLaysOutOnResize()
         Open()
         FocusDay(3)
         lz(3).Items(0).Selected = True
@@ -116,7 +116,10 @@ Public Class MonatXTests
             Assert.Equal({"Wollen Sie diesen Eintrag löschen? Team meeting"}, no.Texts)
         End Using
         Assert.Equal(2, lz(3).Items.Count)
+        form.Width += 70
+        Assert.Equal(form.Width / 7, lz(1).Width, 0)
         FocusDay(3)
+        lz(3).Items(0).Selected = True
         Using New Answer("Yes")
             Context(2).PerformClick()
         End Using

@@ -135,16 +135,16 @@ Public Class RuleTests
         Assert.Null(WeekdayNameB(8))
     End Sub
 
-    ''' <summary>Opens monatX on the given month under the given culture.</summary>
-    Private Function MonatXOn(ByVal culture As String, ByVal month As Integer) As MonatX.MonatX
+    ''' <summary>Opens monatX on the given month under the given culture and its language.</summary>
+    Private Function MonatXOn(ByVal culture As String, ByVal month As Integer, Optional ByVal year As Integer = 2026) As MonatX.MonatX
         Calendar({})
         Threading.Thread.CurrentThread.CurrentCulture = New CultureInfo(culture)
         ' As in a new process, no layout runs before the form has loaded.
         Power = False
         Dim overview As New MonatX.MonatX
         overview.Show()
-        Sprache = 0
-        MonatX.Module1.Jahr = 2026
+        Sprache = If(culture.StartsWith("de"), 0, 1)
+        MonatX.Module1.Jahr = year
         MonatX.Module1.Monat = month
         overview.createMonat()
         Return overview
@@ -162,14 +162,15 @@ Public Class RuleTests
     End Sub
 
     <Fact>
-    Public Sub MonatXGivesAMonthItsWeekRowsAndJanuarySix()
+    Public Sub MonatXGivesAMonthTheWeekRowsOfItsFirstWeekdayAndJanuarySixSoEveryDayShows()
         Dim height = Screen.PrimaryScreen.WorkingArea.Height
-        Using overview = MonatXOn("de-DE", 2)
-            Assert.Equal(CInt(height / 5 - 7), MonatX.Module1.lz(1).Height)
-        End Using
-        Using overview = MonatXOn("de-DE", 1)
-            Assert.Equal(CInt(height / 6 - 7), MonatX.Module1.lz(1).Height)
-        End Using
+        Dim months As (Culture As String, Year As Integer, Month As Integer, Rows As Integer)() = {("de-DE", 2026, 2, 5), ("de-DE", 2026, 1, 6), ("en-US", 2027, 1, 6), ("en-GB", 2026, 11, 6)}
+        For Each shown In months
+            Using overview = MonatXOn(shown.Culture, shown.Month, shown.Year)
+                Assert.Equal(CInt(height / shown.Rows - 7), MonatX.Module1.lz(1).Height)
+                Assert.Equal(Date.DaysInMonth(shown.Year, shown.Month), Enumerable.Range(1, 31).Count(Function(d) MonatX.Module1.lz(d).Visible))
+            End Using
+        Next
     End Sub
 
     <Fact>
