@@ -543,9 +543,9 @@ Public Class Form1
                 If mode = False Then
 
                     ' The search resumes after the last hit held in anfang, so repeating it finds
-                    ' the next match. It starts over once anfang reaches the last row, or after a
+                    ' the next match. It starts over once anfang has passed the last row, or after a
                     ' pass that found nothing.
-                    If anfang >= ListView1.Items.Count - 1 Then anfang = 0
+                    If anfang > ListView1.Items.Count - 1 Then anfang = 0
                     mouse(11)
                     For n = anfang To ListView1.Items.Count - 1
                         daten = ListView1.Items(n).SubItems(3).Text
@@ -569,7 +569,7 @@ Public Class Form1
                 If mode = True Then
 
                     ' Grid rows start at 1 because row 0 is the header.
-                    If anfang >= CF1.Rows.Count - 1 Then anfang = 1
+                    If anfang > CF1.Rows.Count - 1 Then anfang = 1
                     mouse(11)
                     For n = anfang To CF1.Rows.Count - 1
                         daten = CF1(n, 3)
@@ -755,7 +755,7 @@ Public Class Form1
 
         If mode = False Then
 
-            If anfang >= ListView1.Items.Count - 1 Then
+            If anfang > ListView1.Items.Count - 1 Then
                 anfang = 0
             End If
             mouse(11)
@@ -774,7 +774,7 @@ Public Class Form1
             If n = ListView1.Items.Count Then anfang = 0
         End If
         If mode = True Then
-            If anfang >= CF1.Rows.Count - 1 Then anfang = 1
+            If anfang > CF1.Rows.Count - 1 Then anfang = 1
             mouse(11)
             For n = anfang To CF1.Rows.Count - 1
                 daten = CF1(n, 3)

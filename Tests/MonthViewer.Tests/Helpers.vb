@@ -21,6 +21,11 @@ Friend Module Helpers
         "8	2026-12-15 12:00	2026-12-15 13:00	Lunch	Work	False	NoRecurrence",
         "9	2027-01-03 10:00	2027-01-03 11:00	After	Work	False	NoRecurrence"}
 
+    ''' <summary>Two appointments on December's last two days whose subjects both hold "call".</summary>
+    Public LastDays As String() = {
+        "10	2026-12-30 16:00	2026-12-30 17:00	Call Anna	Private	False	NoRecurrence",
+        "11	2026-12-31 20:00	2026-12-31 21:00	Late call	Private	False	NoRecurrence"}
+
     ''' <summary>Points the Pocket Outlook stand-in at a new calendar file with these lines, under
     ''' German settings.</summary>
     Function Calendar(ByVal lines As String()) As String

@@ -156,16 +156,19 @@ Public Class MonthViewerTests
     <Fact>
     Public Sub MV10_SearchSelectsTheNextRowWhoseSubjectHoldsTheText()
         form = OpenMonthViewer()
+        Calendar(December.Concat(LastDays).ToArray())
         readCalendar(form.ListView1, form.Label1)
-        ' Menu and toolbar take turns: four hits, a pass that finds nothing, then the first again.
+        ' Menu and toolbar take turns: four hits, a pass that finds nothing, then the first again;
+        ' then "CALL": a hit on the last row after one on the row before it, each handler after the other.
         Dim found As New List(Of String)
-        Using New Answer("OK", "CHOIR")
-            For pass = 0 To 10
-                If pass Mod 2 = 0 Then form.MenuItem15.PerformClick() Else Handler(form, "ToolBar1_ButtonClick", New ToolBarButtonClickEventArgs(form.ToolBarButton2))
-                found.Add(String.Join(" ", form.ListView1.SelectedIndices.Cast(Of Integer)().Select(Function(i) Rows(form)(i).Split("|"c)(0))))
-            Next
-        End Using
-        Assert.Equal({"7", "14", "21", "28", "28", "7", "14", "21", "28", "28", "7"}, found)
+        Dim toolbar = {False, True, False, True, False, True, False, True, False, True, False, False, True, True, False}
+        For pass = 0 To 14
+            Using New Answer("OK", If(pass < 11, "CHOIR", "CALL"))
+                If toolbar(pass) Then Handler(form, "ToolBar1_ButtonClick", New ToolBarButtonClickEventArgs(form.ToolBarButton2)) Else form.MenuItem15.PerformClick()
+            End Using
+            found.Add(String.Join(" ", form.ListView1.SelectedIndices.Cast(Of Integer)().Select(Function(i) Rows(form)(i).Split("|"c)(0))))
+        Next
+        Assert.Equal({"7", "14", "21", "28", "28", "7", "14", "21", "28", "28", "7", "30", "31", "30", "31"}, found)
     End Sub
 
     <Fact>

@@ -43,19 +43,22 @@ Public Class RuleTests
     <Fact>
     Public Sub GridSearchMovesTheCurrentRowStartsOverAfterAPassWithoutHitAndOpenActsOnIt()
         form = OpenMonthViewer()
+        Calendar(December.Concat(LastDays).ToArray())
         form.MenuItem12.PerformClick()
         Dim grid = form.C1FlexGrid1
         Dim found As New List(Of String)
-        Using New Answer("OK", "lunch")
-            ' A pass from the row after Lunch finds nothing and leaves the row; the next finds Lunch.
-            For Each toolbar In {False, True, True, False, False}
-                grid.Row = 2
-                If toolbar Then Handler(form, "ToolBar1_ButtonClick", New ToolBarButtonClickEventArgs(form.ToolBarButton2)) Else form.MenuItem15.PerformClick()
-                found.Add(CStr(grid(grid.Row, 3)))
-            Next
-        End Using
-        Assert.Equal({"Lunch", "Dentist", "Lunch", "Dentist", "Lunch"}, found)
-        Assert.StartsWith("Appointment: Lunch, ", Output(Sub() grid.ContextMenu.MenuItems(1).PerformClick()))
+        ' A pass from the row after Lunch finds nothing and leaves the row; the next finds Lunch.
+        ' Then "call": the last row after the row before it, each handler after the other.
+        Dim toolbar = {False, True, True, False, False, False, True, True, False}
+        For pass = 0 To 8
+            grid.Row = 2
+            Using New Answer("OK", If(pass < 5, "lunch", "call"))
+                If toolbar(pass) Then Handler(form, "ToolBar1_ButtonClick", New ToolBarButtonClickEventArgs(form.ToolBarButton2)) Else form.MenuItem15.PerformClick()
+            End Using
+            found.Add(CStr(grid(grid.Row, 3)))
+        Next
+        Assert.Equal({"Lunch", "Dentist", "Lunch", "Dentist", "Lunch", "Call Anna", "Late call", "Call Anna", "Late call"}, found)
+        Assert.StartsWith("Appointment: Late call, ", Output(Sub() grid.ContextMenu.MenuItems(1).PerformClick()))
     End Sub
 
     <Fact>
@@ -66,7 +69,8 @@ Public Class RuleTests
             form.MenuItem15.PerformClick()
         End Using
         Assert.Equal(0, form.ListView1.SelectedIndices.Count)
-        anfang = 31
+        ' After a hit on the last row anfang has passed it.
+        anfang = 32
         Using New Answer("OK", "meeting")
             form.MenuItem15.PerformClick()
         End Using
