@@ -116,8 +116,8 @@ Namespace InTheHand.PocketOutlook
 
         ''' <summary>
         ''' Keeps the items that meet every condition [Property] op "value" of the filter, joined by
-        ''' AND. Start and End compare by date, the value read in the current culture; other
-        ''' properties compare as text.
+        ''' AND. Start and End compare as date and time, the value read in the current culture
+        ''' (a date alone is its midnight); other properties compare as text.
         ''' </summary>
         Public Function Restrict(ByVal filter As String) As OutlookItemCollection
             Dim conditions = Regex.Matches(filter, "\[(\w+)\]\s*(>=|<=|<>|=|>|<)\s*""([^""]*)""").Cast(Of Match)().
@@ -154,10 +154,7 @@ Namespace InTheHand.PocketOutlook
         Private Shared Function Meets(ByVal a As Appointment, ByVal condition As String()) As Boolean
             Dim value As Object = Field(a, condition(0))
             Dim other As Object = condition(2)
-            If TypeOf value Is Date Then
-                value = CDate(value).Date
-                other = CDate(other).Date
-            End If
+            If TypeOf value Is Date Then other = CDate(other)
             Dim order = Comparer.Default.Compare(value, other)
             Select Case condition(1)
                 Case ">=" : Return order >= 0

@@ -151,16 +151,16 @@ Public Class MonatX
         outlookApp = New OutlookApplication()
         tg = Day(DateAdd(DateInterval.Day, -1, DateSerial(Jahr, Monat + 1, 1)))
 
-        ed = DateSerial(Jahr, Monat, tg)
+        ed = DateAdd(DateInterval.Second, -1, DateSerial(Jahr, Monat + 1, 1))
         Dim calx As OutlookItemCollection
         calx = outlookApp.Calendar.Items
 
         ' Recurring appointments are included as single occurrences, in order of start time.
         calx.IncludeRecurrences = True
         calx.Sort("[Start]", False)
-        ' Only appointments whose start falls between the first and last day of the shown
-        ' month are kept. Both dates are passed as quoted short date strings.
-        calx = calx.Restrict("[Start] >= " & """" & FormatDateTime(DateSerial(Jahr, Monat, 1), DateFormat.ShortDate) & """" & " AND " & "[Start] <= " & """" & FormatDateTime(ed, DateFormat.ShortDate) & """")
+        ' Only appointments whose start falls between the first and the end of the last day of
+        ' the shown month are kept. Both are passed as quoted date strings, the end with its time.
+        calx = calx.Restrict("[Start] >= " & """" & FormatDateTime(DateSerial(Jahr, Monat, 1), DateFormat.ShortDate) & """" & " AND " & "[Start] <= " & """" & FormatDateTime(ed, DateFormat.GeneralDate) & """")
         For Each app In calx
 
             ' The day of the start date picks the list, so lz index and day of month must stay

@@ -33,9 +33,10 @@ Module Module1
 
 
         ' Last day of the month, taken as the day before the 1st of the next month. For Monat =
-        ' 12, DateSerial rolls month 13 into January of the next year, so TT is 31.
+        ' 12, DateSerial rolls month 13 into January of the next year, so TT is 31. D8 is the
+        ' last second of that day, so the whole day is read.
         TT = Day(DateAdd(DateInterval.Day, -1, DateSerial(Jahr, Monat + 1, 1)))
-        D8 = DateSerial(Jahr, Monat, TT)
+        D8 = DateAdd(DateInterval.Second, -1, DateSerial(Jahr, Monat + 1, 1))
         Dim Items As InTheHand.PocketOutlook.OutlookItemCollection = app.Calendar.Items
         Dim myAppointment As InTheHand.PocketOutlook.Appointment
 
@@ -201,7 +202,7 @@ Module Module1
 
 
         TT = Day(DateAdd(DateInterval.Day, -1, DateSerial(Jahr, Monat + 1, 1)))
-        D8 = DateSerial(Jahr, Monat, TT)
+        D8 = DateAdd(DateInterval.Second, -1, DateSerial(Jahr, Monat + 1, 1))
         Dim Items As InTheHand.PocketOutlook.OutlookItemCollection = app.Calendar.Items
         Dim myAppointment As InTheHand.PocketOutlook.Appointment
 

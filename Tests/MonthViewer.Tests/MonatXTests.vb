@@ -14,10 +14,12 @@ Public Class MonatXTests
         File.Delete(fontIni)
     End Sub
 
-    ''' <summary>Opens monatX on this month, in German, with two appointments on the 3rd.</summary>
+    ''' <summary>Opens monatX on this month, in German, with two appointments on the 3rd and one in
+    ''' the afternoon of the last day.</summary>
     Private Sub Open(Optional ByVal culture As String = "de-DE")
         Calendar({"1	" & first.AddDays(2).ToString("yyyy-MM-dd") & " 09:00	" & first.AddDays(2).ToString("yyyy-MM-dd") & " 10:00	Team meeting	Work	False	NoRecurrence",
-                  "2	" & first.AddDays(2).ToString("yyyy-MM-dd") & " 14:00	" & first.AddDays(2).ToString("yyyy-MM-dd") & " 15:00	Dentist	Private	False	NoRecurrence"})
+                  "2	" & first.AddDays(2).ToString("yyyy-MM-dd") & " 14:00	" & first.AddDays(2).ToString("yyyy-MM-dd") & " 15:00	Dentist	Private	False	NoRecurrence",
+                  "3	" & first.AddMonths(1).AddDays(-1).ToString("yyyy-MM-dd") & " 15:00	" & first.AddMonths(1).AddDays(-1).ToString("yyyy-MM-dd") & " 16:00	Review	Work	False	NoRecurrence"})
         Threading.Thread.CurrentThread.CurrentCulture = New CultureInfo(culture)
         Environment.SetEnvironmentVariable("LC_ALL", "de_DE.UTF-8")
         ' As in a new process, no layout runs before the form has loaded and no size is read.
@@ -57,6 +59,7 @@ Public Class MonatXTests
         Assert.Equal("3, " & Mid(WeekdayNameB(Weekday(first.AddDays(2))), 1, 2), lz(3).Columns(0).Text)
         Assert.Equal({"Team meeting", "Dentist"}, lz(3).Items.Cast(Of ListViewItem)().Select(Function(i) i.Text))
         Assert.Equal("2", lz(3).Items(1).SubItems(1).Text)
+        Assert.Equal("Review", lz(Day(first.AddMonths(1).AddDays(-1))).Items(0).Text)
         Assert.Equal(Day(first.AddMonths(1).AddDays(-1)), Enumerable.Range(1, 31).Count(Function(d) lz(d).Visible))
     End Sub
 

@@ -52,6 +52,10 @@ Public Class MonthViewerTests
         Assert.Equal({"1|09:00-10:00|Team meeting|2", "1|14:00-15:30|Dentist|3", "2|||-1"}, list.Take(3))
         Assert.Contains("5-7|10:00-12:00|Trip|4", list)
         Assert.Equal("Mo", form.ListView1.Items(Array.IndexOf(list, "28|18:00-19:00|Choir|6")).Text)
+        ' The last day is read to its end.
+        Calendar(December.Concat(LastDays).ToArray())
+        readCalendar(form.ListView1, form.Label1)
+        Assert.Equal("31|20:00-21:00|Late call|11", Rows(form).Last())
     End Sub
 
     <Fact>
@@ -63,6 +67,9 @@ Public Class MonthViewerTests
         Assert.Equal({"WT", "Tag", "Zeit", "Betreff"}, Enumerable.Range(0, 4).Select(Function(c) grid.Cols(c).Caption))
         Assert.Equal(1 + 32, grid.Rows.Count)
         Assert.Equal({"Di", "1", "09:00-10:00", "Team meeting", "2"}, Enumerable.Range(0, 5).Select(Function(c) CStr(grid(1, c))))
+        Calendar(December.Concat(LastDays).ToArray())
+        readCalendar2(form.Label1)
+        Assert.Equal("Late call", grid(grid.Rows.Count - 1, 3))
         form.Refresh()
         Assert.Equal(0, grid.Cols(4).Width)
         form.Close()
