@@ -636,6 +636,7 @@ Public Class Form1
         ComboBox1.Items.Add("*.*")
 
 
+        catold = ""
         For prop = 1 To o
 
             cat = oid(prop)

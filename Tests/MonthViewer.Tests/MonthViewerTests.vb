@@ -103,6 +103,11 @@ Public Class MonthViewerTests
         form.MenuItem11.PerformClick()
         form.Button4.PerformClick()
         Assert.Equal({"*.*", "Private", "Work"}, form.ComboBox1.Items.Cast(Of Object)().Select(Function(i) CStr(i)))
+        ' A calendar with one category lists it too.
+        Calendar(December.Select(Function(l) l.Replace("Private", "Work")).ToArray())
+        form.Button4.PerformClick()
+        Assert.Equal({"*.*", "Work"}, form.ComboBox1.Items.Cast(Of Object)().Select(Function(i) CStr(i)))
+        Calendar(December)
         form.ComboBox1.Text = "Work"
         form.Button6.PerformClick()
         Assert.False(form.Panel1.Visible)
