@@ -211,7 +211,7 @@ namespace c1
             {
                 // SND_FILENAME without SND_ASYNC plays synchronously, so this call blocks until
                 // the sound finishes.
-                PlaySound(Conversions.ToCharArrayRankOne(strFileName), IntPtr.Zero, PlaySoundFlags.SND_FILENAME);
+                PlaySound(Conversions.ToCharArrayRankOne(strFileName + "\0"), IntPtr.Zero, PlaySoundFlags.SND_FILENAME);
             }
         }
         public static void BeendenXP()

@@ -90,7 +90,7 @@ Module DT_Picker
         Try
             ' Returns True whenever no managed exception is thrown; the control's own result is
             ' not checked.
-            SendMessageSTR(DTPr_hWnd, DTM_SETFORMATW, 0, CType(strFormat, Char()))
+            SendMessageSTR(DTPr_hWnd, DTM_SETFORMATW, 0, CType(strFormat & vbNullChar, Char()))
             Return True
         Catch ex As Exception
 
@@ -160,7 +160,7 @@ Module DT_Picker
             ' The style flags are distinct bits, so adding them equals Or; listing one flag twice
             ' would not. The control sits at 0,0 inside the found panel, so the panel's position
             ' decides where it shows.
-            Dim hDTPicker As IntPtr = CreateWindowEx(0, DATETIMEPICK_CLASS.ToCharArray, "".ToCharArray, _
+            Dim hDTPicker As IntPtr = CreateWindowEx(0, (DATETIMEPICK_CLASS & vbNullChar).ToCharArray, vbNullChar.ToCharArray, _
                      WS_VISIBLE + WS_CHILD + WS_BORDER, _
              0, 0, cWidth, cHeight, hParentFormL_test, 0, 0, Nothing)
             If IntPtr.Zero.Equals(hDTPicker) Then
@@ -239,11 +239,11 @@ Module DT_Picker
                 "The error no. returned is: " & System.Runtime.InteropServices.Marshal.GetLastWin32Error, MsgBoxStyle.Critical, "WinAPI Error")
                 Return IntPtr.Zero
             End If
-            ' Same search and placement as Load_DTPicker, but builds a month calendar instead of a
-            ' date picker.
-            Dim hDTPicker As IntPtr = CreateWindowEx(0, MONTHCAL_CLASS.ToCharArray, "".ToCharArray, _
+            ' Same search as Load_DTPicker, but builds a month calendar instead of a date picker,
+            ' cTop pixels down in the panel.
+            Dim hDTPicker As IntPtr = CreateWindowEx(0, (MONTHCAL_CLASS & vbNullChar).ToCharArray, vbNullChar.ToCharArray, _
                      WS_VISIBLE + WS_CHILD + WS_BORDER, _
-             0, 0, cWidth, cHeight, hParentFormL_test, 0, 0, Nothing)
+             0, cTop, cWidth, cHeight, hParentFormL_test, 0, 0, Nothing)
             If IntPtr.Zero.Equals(hDTPicker) Then
                 MsgBox("Can't create DTPicker. returned is: " & System.Runtime.InteropServices.Marshal.GetLastWin32Error, MsgBoxStyle.Critical, "WinAPI Error")
                 Return IntPtr.Zero

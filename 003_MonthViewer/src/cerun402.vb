@@ -337,9 +337,9 @@ Public Module cerun402
         'Play a wave file
         Public Overloads Sub Play(ByVal strFileName As String)
 
-            ' The string is passed as a Char array with SND_FILENAME so it is read as a path.
-            ' SND_SYNC is zero, so Play blocks until the sound ends.
-            PlaySound(CType(strFileName, Char()), IntPtr.Zero, _
+            ' The string is passed as a null-terminated Char array with SND_FILENAME so it is read
+            ' as a path. SND_SYNC is zero, so Play blocks until the sound ends.
+            PlaySound(CType(strFileName & vbNullChar, Char()), IntPtr.Zero, _
                 PlaySoundFlags.SND_FILENAME)
 
         End Sub

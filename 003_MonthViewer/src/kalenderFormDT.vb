@@ -26,7 +26,7 @@ Partial Public Class Kalender
         Panel1.Text = "pnlStartDate"
         ' The window is found by its caption, so Me.Text must stay "Kalender..." and unique. Only
         ' Label1 is translated.
-        Form_hWnd = FindWindow(Nothing, Me.Text.ToCharArray)
+        Form_hWnd = FindWindow(Nothing, (Me.Text & vbNullChar).ToCharArray)
         ' Panel1's size is passed as the picker's size, and its text is set just above.
         pStartDate_hWnd = DT_Picker.Load_DTPicker2(Form_hWnd, Panel1.Text, 0, Panel1.Size.Width, Panel1.Size.Height)
     End Sub
