@@ -224,9 +224,9 @@ Public Class Form1
         C1FlexGrid1.Cols(0).Width = 18
         C1FlexGrid1.Cols(1).Width = 20
         C1FlexGrid1.Cols(2).Width = 63
-        ' The subject column gets the grid width minus columns 0 and 1 and 14 pixels. For a 240
-        ' pixel grid that is 240 - 18 - 20 - 14 = 188.
-        C1FlexGrid1.Cols(3).Width = C1FlexGrid1.Width - C1FlexGrid1.Cols(0).Width - C1FlexGrid1.Cols(1).Width - 14
+        ' The subject column gets the grid width minus columns 0 to 2 and 14 pixels. For a 240
+        ' pixel grid that is 240 - 18 - 20 - 63 - 14 = 125.
+        C1FlexGrid1.Cols(3).Width = C1FlexGrid1.Width - C1FlexGrid1.Cols(0).Width - C1FlexGrid1.Cols(1).Width - C1FlexGrid1.Cols(2).Width - 14
         ' Column 4 holds the OID read by the context menu handlers; width 0 keeps it hidden.
         C1FlexGrid1.Cols(4).Width = 0
         Label1.Top = ListView1.Height
@@ -404,6 +404,7 @@ Public Class Form1
 
         ' 7 is the No result of a Yes/No message box.
         If Microsoftx = 7 Then Exit Sub
+        Err.Clear()
         Dim Simp As New OutlookApplication
         Dim r As Appointment
         r = CType(Simp.GetItemFromOid(o, ItemType.Appointment), Appointment)
@@ -414,7 +415,8 @@ Public Class Form1
         Dim typ As ItemType
         typ = CType(0, ItemType)
         Simp = Nothing
-
+        ' A lookup or delete that failed leaves the row as it is.
+        If Err.Number <> 0 Then Exit Sub
         If mode = False Then ListView1.Items.Remove(ListView1.Items(X))
         ' In grid mode only the time and subject cells are cleared, so the day row stays in the
         ' table.

@@ -278,9 +278,8 @@ Module Module1
                 termine(MX, 7) = lenX(CStr(Day(D2))) & lenX(CStr(Hour(Z2))) & lenX(CStr(Minute(Z2)))
                 Z8 = myAppointment.RecurrencePattern.RecurrenceType
 
-                If myAppointment.AllDayEvent Then Z5 = 4
 
-                ' Image index: 0 daily, 1 weekly, 2 monthly, 3 yearly, otherwise 5.
+                ' Image index: 0 daily, 1 weekly, 2 monthly, 3 yearly, otherwise 5; 4 for all day.
                 Select Case Z8
 
                     Case InTheHand.PocketOutlook.RecurrenceType.Daily
@@ -295,6 +294,7 @@ Module Module1
                     Case Else
                         Z5 = 5
                 End Select
+                If myAppointment.AllDayEvent Then Z5 = 4
                 termine(MX, 6) = Z5
                 If MX > 100 Then PX.Maximum = MX + 1
 
@@ -329,6 +329,7 @@ Module Module1
                     termine(Z1, 2) = Day(Z7)
                     termine(Z1, 7) = lenX(CStr(Day(Z7))) & "0000"
                     termine(Z1, 5) = -1
+                    termine(Z1, 6) = -1
                 Next
             End If
         Next
