@@ -408,6 +408,7 @@ Public Class MonatX
         Dim t
         t = e.GetType.BaseType.FullName
         Dim a, xw, tg, x
+        Power = False
         xw = Day(DateAdd(DateInterval.Day, -1, DateSerial(Jahr, Monat + 1, 1)))
         a = 0
 
@@ -418,7 +419,7 @@ Public Class MonatX
                 Exit For
             End If
         Next
-        If a = 0 Then Exit Sub
+        If a = 0 Then Power = True : Exit Sub
         ' The box comes once the focused day is found, since closing it need not give the focus
         ' back to that day's list.
         MsgBox(t)
@@ -430,6 +431,7 @@ Public Class MonatX
     End Sub
 
     Private Sub cmenuItem2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        Power = False
         Dim a, xw, t, it, x
         xw = Day(DateAdd(DateInterval.Day, -1, DateSerial(Jahr, Monat + 1, 1)))
         a = 0
@@ -439,13 +441,13 @@ Public Class MonatX
                 Exit For
             End If
         Next
-        If a = 0 Then Exit Sub
+        If a = 0 Then Power = True : Exit Sub
 
         On Error Resume Next
         t = lz(a).SelectedIndices(0)
 
         it = lz(a).Items(t).SubItems(1).Text
-        If it = -1 Then Exit Sub
+        If it = -1 Then Power = True : Exit Sub
 
         Dim outlookApp As OutlookApplication
 
@@ -463,6 +465,7 @@ Public Class MonatX
 
     Private Sub cmenuItem3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
         Dim a, b, xw, t, tx, it, x
+        Power = False
         xw = Day(DateAdd(DateInterval.Day, -1, DateSerial(Jahr, Monat + 1, 1)))
         a = 0
         For x = 1 To xw
@@ -471,13 +474,13 @@ Public Class MonatX
                 Exit For
             End If
         Next
-        If a = 0 Then Exit Sub
+        If a = 0 Then Power = True : Exit Sub
         ' Without a selected entry there is nothing to delete.
-        If lz(a).SelectedIndices.Count = 0 Then Exit Sub
+        If lz(a).SelectedIndices.Count = 0 Then Power = True : Exit Sub
         t = lz(a).SelectedIndices(0)
         tx = lz(a).Items(t).Text
         it = lz(a).Items(t).SubItems(1).Text
-        If it = -1 Then Exit Sub
+        If it = -1 Then Power = True : Exit Sub
         If Sprache = 0 Then
             b = MsgBox("Wollen Sie diesen Eintrag löschen? " & tx, MsgBoxStyle.Question + MsgBoxStyle.YesNo, "Löschen...")
         End If
@@ -485,7 +488,7 @@ Public Class MonatX
             b = MsgBox("Would you like delete this entry? " & tx, MsgBoxStyle.Question + MsgBoxStyle.YesNo, "Delete...")
         End If
         ' 7 is the No answer of the Yes/No box.
-        If b = 7 Then Exit Sub
+        If b = 7 Then Power = True : Exit Sub
         Dim outlookApp As OutlookApplication
 
         outlookApp = New OutlookApplication()
