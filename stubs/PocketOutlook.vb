@@ -135,7 +135,7 @@ Namespace InTheHand.PocketOutlook
             Dim limits = conditions.Where(Function(c) c(0) = "Start" AndAlso c(1).StartsWith("<")).Select(Function(c) CDate(c(2))).ToList()
             Dim result As New List(Of Appointment) From {a}
             If a.RecurrencePattern.RecurrenceType = RecurrenceType.NoRecurrence OrElse limits.Count = 0 Then Return result
-            Dim last = limits.Min().AddDays(1)
+            Dim last = limits.Min()
             Dim n = 1
             Do
                 Dim start As Date
@@ -145,7 +145,7 @@ Namespace InTheHand.PocketOutlook
                     Case RecurrenceType.Monthly, RecurrenceType.MonthlyNth : start = a.Start.AddMonths(n)
                     Case Else : start = a.Start.AddYears(n)
                 End Select
-                If start >= last Then Return result
+                If start > last Then Return result
                 result.Add(a.Occurrence(start))
                 n += 1
             Loop
