@@ -53,7 +53,7 @@ namespace c1
         public static extern int FindWindow([MarshalAs(UnmanagedType.VBByRefStr)] ref string lpClassName, [MarshalAs(UnmanagedType.VBByRefStr)] ref string lpWindowName);
         public static void msgShare()
         {
-            object expression = null;
+            object text = null;
             // Nothing is shown unless Share is set; a Share of false suppresses the demo notice
             // entirely.
             if (Operators.ConditionalCompareObjectEqual(cerun402.Share, false, false))
@@ -62,15 +62,15 @@ namespace c1
             }
             if (Operators.ConditionalCompareObjectEqual(cerun402.Sprache, 0, false))
             {
-                expression = "Dies ist eine Demoversion, es sind nicht alle Funktionen verfügbar.";
+                text = "Dies ist eine Demoversion, es sind nicht alle Funktionen verfügbar.";
             }
             if (Operators.ConditionalCompareObjectEqual(cerun402.Sprache, 1, false))
             {
-                expression = "This is a Demo version. Not all functions are available.";
+                text = "This is a Demo version. Not all functions are available.";
             }
-            // If Sprache is neither 0 nor 1 (for example readSprache was never called), expression
+            // If Sprache is neither 0 nor 1 (for example readSprache was never called), text
             // stays null and the box appears with an empty message.
-            Interaction.MsgBox(expression, MsgBoxStyle.Information, "Demo...");
+            Interaction.MsgBox(text, MsgBoxStyle.Information, "Demo...");
         }
 
         public static void ControlPanel(object Option1, object Option2)
@@ -84,10 +84,10 @@ namespace c1
         {
             // Only the low byte is kept, which is the primary language part of the LANGID, so
             // every regional variant of that language maps to the same value.
-            int expression = cerun402.GetUserDefaultLangID() & 255;
+            int language = cerun402.GetUserDefaultLangID() & 255;
             // Primary language 7 selects German texts (Sprache 0); every other language falls back
             // to English (Sprache 1).
-            if (expression == 7)
+            if (language == 7)
             {
                 cerun402.Sprache = 0;
                 return;
@@ -102,7 +102,7 @@ namespace c1
             // the line starts "12#".
             object line = Operators.ConcatenateObject(Operators.ConcatenateObject(Conversions.ToString(checked(Strings.Len(Anwendung) + 2)) + "#" + "\"", Anwendung), '"');
             StreamWriter streamWriter = File.CreateText(Conversions.ToString(Ziel));
-            ((TextWriter)streamWriter).WriteLine(line);
+            streamWriter.WriteLine(line);
             streamWriter.Flush();
             streamWriter.Close();
         }
@@ -117,21 +117,21 @@ namespace c1
 
         public static void ProgrammInfo()
         {
-            string str = "\r\n";
-            string str2 = "Mail: info@torvirel.example";
-            string str5 = "Tel: 01805 000000000";
+            string newLine = "\r\n";
+            string mailaddr = "Mail: info@torvirel.example";
+            string telefonnr = "Tel: 01805 000000000";
             object prompt;
-            string str3;
+            string web;
             if (Operators.ConditionalCompareObjectEqual(cerun402.Sprache, 0, false))
             {
-                str3 = "Internet: www.torvirel.example";
+                web = "Internet: www.torvirel.example";
                 // The German text adds the telephone line; the English text below omits it.
-                prompt = Operators.ConcatenateObject(Operators.ConcatenateObject("© 2004 Torvirel.example" + str + "Autor: Jan Beispiel" + str + "Musterstadt (Deutschland)" + str + "Version: ", cerun402.ver), str + str2 + str + str3 + str + str5);
+                prompt = Operators.ConcatenateObject(Operators.ConcatenateObject("© 2004 Torvirel.example" + newLine + "Autor: Jan Beispiel" + newLine + "Musterstadt (Deutschland)" + newLine + "Version: ", cerun402.ver), newLine + mailaddr + newLine + web + newLine + telefonnr);
             }
             else
             {
-                str3 = "Web: www.torvirel.example/en";
-                prompt = Operators.ConcatenateObject(Operators.ConcatenateObject("© 2004 Torvirel.example" + str + "Author: Jan Beispiel" + str + "Sample City (Germany)" + str + "Version: ", cerun402.ver), str + str2 + str + str3);
+                web = "Web: www.torvirel.example/en";
+                prompt = Operators.ConcatenateObject(Operators.ConcatenateObject("© 2004 Torvirel.example" + newLine + "Author: Jan Beispiel" + newLine + "Sample City (Germany)" + newLine + "Version: ", cerun402.ver), newLine + mailaddr + newLine + web);
             }
             Interaction.MsgBox(prompt, MsgBoxStyle.Exclamation, null);
         }
