@@ -21,10 +21,10 @@ Public Class MonatX
         lesenSchrift()
         Jahr = Year(Now)
         Monat = Month(Now)
-        ' The language is read before ceateList, since AddContextmenu picks its texts from
+        ' The language is read before createList, since AddContextmenu picks its texts from
         ' Sprache.
         initsprache()
-        ceateList()
+        createList()
         createMonat()
         ' Resize rebuilds the grid only after this point.
         Power = True
@@ -46,7 +46,7 @@ Public Class MonatX
     ''' Builds 31 lists once, indexed by day of month. createMonat only moves, fills and shows
     ''' them.
     ''' </summary>
-    Public Sub ceateList()
+    Public Sub createList()
         AddContextmenu()
         Dim i, j
         j = Me.Width / 7

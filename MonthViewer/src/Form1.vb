@@ -361,15 +361,15 @@ Public Class Form1
             ctlFileWriter.Close()
             Shellx(Pfad & "oid.exe", "")
         Else
-            Dim Simp As New OutlookApplication
-            r = CType(Simp.GetItemFromOid(o, ItemType.Appointment), Appointment)
+            Dim outlookApp As New OutlookApplication
+            r = CType(outlookApp.GetItemFromOid(o, ItemType.Appointment), Appointment)
             r.Display()
             r.Dispose()
-            Simp.Dispose()
+            outlookApp.Dispose()
             r = Nothing
             Dim typ As ItemType
             typ = CType(0, ItemType)
-            Simp = Nothing
+            outlookApp = Nothing
         End If
     End Sub
 
@@ -394,27 +394,27 @@ Public Class Form1
             o = CF1(CF1.Row, 4)
         End If
         If o = -1 Then Exit Sub
-        Dim Microsoftx As Object
+        Dim antwort As Object
         If Sprache = 0 Then
-            Microsoftx = MsgBox("Wollen Sie diesen Eintrag löschen? " & cmText, vbQuestion + vbYesNo, "Löschen...")
+            antwort = MsgBox("Wollen Sie diesen Eintrag löschen? " & cmText, vbQuestion + vbYesNo, "Löschen...")
         End If
         If Sprache = 1 Then
-            Microsoftx = MsgBox("Would you like delete this entry? " & cmText, vbQuestion + vbYesNo, "Delete...")
+            antwort = MsgBox("Would you like delete this entry? " & cmText, vbQuestion + vbYesNo, "Delete...")
         End If
 
         ' 7 is the No result of a Yes/No message box.
-        If Microsoftx = 7 Then Exit Sub
+        If antwort = 7 Then Exit Sub
         Err.Clear()
-        Dim Simp As New OutlookApplication
+        Dim outlookApp As New OutlookApplication
         Dim r As Appointment
-        r = CType(Simp.GetItemFromOid(o, ItemType.Appointment), Appointment)
+        r = CType(outlookApp.GetItemFromOid(o, ItemType.Appointment), Appointment)
         r.Delete()
         r.Dispose()
-        Simp.Dispose()
+        outlookApp.Dispose()
         r = Nothing
         Dim typ As ItemType
         typ = CType(0, ItemType)
-        Simp = Nothing
+        outlookApp = Nothing
         ' A lookup or delete that failed leaves the row as it is.
         If Err.Number <> 0 Then Exit Sub
         If mode = False Then ListView1.Items.Remove(ListView1.Items(X))
@@ -443,22 +443,22 @@ Public Class Form1
         If mode = True Then
             o = CF1(CF1.Row, 4)
         End If
-        Dim Simp As New OutlookApplication
+        Dim outlookApp As New OutlookApplication
         Dim r As Appointment
-        r = CType(Simp.GetItemFromOid(o, ItemType.Appointment), Appointment)
+        r = CType(outlookApp.GetItemFromOid(o, ItemType.Appointment), Appointment)
 
         Dim f As Folder
 
-        f = Simp.GetDefaultFolder(Folders.Infrared)
+        f = outlookApp.GetDefaultFolder(Folders.Infrared)
         f.AddItemToInfraredFolder(ItemType.Appointment, r)
         f.SendToInfrared()
         r.Dispose()
-        Simp.Dispose()
+        outlookApp.Dispose()
         f.Dispose()
         r = Nothing
         Dim typ As ItemType
         typ = CType(0, ItemType)
-        Simp = Nothing
+        outlookApp = Nothing
     End Sub
 
     Private Sub ListView1_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ListView1.SelectedIndexChanged
@@ -537,11 +537,11 @@ Public Class Form1
                 ' Hides the soft input panel before the view is redrawn.
                 InputPanel1.Enabled = False
                 Me.Refresh()
-                Dim Howie As Sound
+                Dim alarm As Sound
                 Dim n As Object
                 Dim daten As Object
                 Dim C As Object
-                Howie = New Sound
+                alarm = New Sound
                 If mode = False Then
 
                     ' The search resumes after the last hit held in anfang, so repeating it finds
@@ -558,7 +558,7 @@ Public Class Form1
                             ' exists at every font size.
                             ListView1.Items(n).ImageIndex = 7
                             ListView1.Items(n).Selected = True
-                            Howie.Play("Windows\alarm1.wav")
+                            alarm.Play("Windows\alarm1.wav")
                             anfang = n + 1
                             mouse(0)
                             Exit For
@@ -578,7 +578,7 @@ Public Class Form1
                         C = InStr(1, LCase(daten), LCase(such))
                         If C > 0 Then
                             CF1.Row = n
-                            Howie.Play("Windows\alarm1.wav")
+                            alarm.Play("Windows\alarm1.wav")
                             anfang = n + 1
                             mouse(0)
                             Exit For
@@ -587,7 +587,7 @@ Public Class Form1
                     If n = CF1.Rows.Count Then anfang = 1
 
                 End If
-                Howie.Play("Windows\alarm3.wav")
+                alarm.Play("Windows\alarm3.wav")
                 mouse(0)
 
             Case 2
@@ -751,10 +751,10 @@ Public Class Form1
         Dim n As Object
         Dim daten As Object
         Dim C As Object
-        Dim Howie As Sound
+        Dim alarm As Sound
         InputPanel1.Enabled = False
         Me.Refresh()
-        Howie = New Sound
+        alarm = New Sound
 
         If mode = False Then
 
@@ -768,7 +768,7 @@ Public Class Form1
                 If C > 0 Then
                     ListView1.Items(n).ImageIndex = 7
                     ListView1.Items(n).Selected = True
-                    Howie.Play("Windows\alarm1.wav")
+                    alarm.Play("Windows\alarm1.wav")
                     anfang = n + 1
                     mouse(0)
                     Exit For
@@ -784,7 +784,7 @@ Public Class Form1
                 C = InStr(1, LCase(daten), LCase(such))
                 If C > 0 Then
                     CF1.Row = n
-                    Howie.Play("Windows\alarm1.wav")
+                    alarm.Play("Windows\alarm1.wav")
                     anfang = n + 1
                     mouse(0)
                     Exit For
@@ -792,7 +792,7 @@ Public Class Form1
             Next
             If n = CF1.Rows.Count Then anfang = 1
         End If
-        Howie.Play("Windows\alarm3.wav")
+        alarm.Play("Windows\alarm3.wav")
         mouse(0)
 
     End Sub

@@ -336,16 +336,16 @@ Module Module1
         ReDim ixx(512)
         maxx = Z1
         For u3 = 1 To Z1
-            Dim univit As New ListViewItem
+            Dim newLvItem As New ListViewItem
 
-            listview.Items.Add(univit)
+            listview.Items.Add(newLvItem)
             d9 = GetMin2()
-            univit.Text = termine(d9, 1)
-            univit.SubItems.Add(termine(d9, 2))
-            univit.SubItems.Add(CStr(termine(d9, 3)))
-            univit.SubItems.Add(CStr(termine(d9, 4)))
-            univit.SubItems.Add(termine(d9, 5))
-            univit.ImageIndex = termine(d9, 6)
+            newLvItem.Text = termine(d9, 1)
+            newLvItem.SubItems.Add(termine(d9, 2))
+            newLvItem.SubItems.Add(CStr(termine(d9, 3)))
+            newLvItem.SubItems.Add(CStr(termine(d9, 4)))
+            newLvItem.SubItems.Add(termine(d9, 5))
+            newLvItem.ImageIndex = termine(d9, 6)
 
         Next
         mouse(0)
