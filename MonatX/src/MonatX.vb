@@ -88,12 +88,12 @@ Public Class MonatX
         gz = (Screen.PrimaryScreen.WorkingArea.Height / 5) - 7
         wc = CultureInfo.CurrentCulture.DateTimeFormat.FirstDayOfWeek
         first = (wc = DayOfWeek.Monday)
-        ' Weekday with 1 gives Sunday=1 … Saturday=7. Sunday is moved to 8 so that, in a
+        ' Weekday from Sunday gives Sunday=1 … Saturday=7. Sunday is moved to 8 so that, in a
         ' Monday-first week, a month starting on Sunday goes in the last column (KnS reaches
         ' c-1 = 7 at column 6).
-        c = Weekday(DateSerial(Jahr, Monat, 1), 1)
+        c = Weekday(DateSerial(Jahr, Monat, 1), FirstDayOfWeek.Sunday)
         If c = 1 Then c = 8
-        If wc = 0 Then c = c + 1
+        If wc = DayOfWeek.Sunday Then c = c + 1
 
         ' Day count of the month is the day before the first of the next month. DateSerial
         ' rolls Monat+1 = 13 into January, so December gives 31 and February 2024 gives 29.
@@ -108,7 +108,7 @@ Public Class MonatX
         ' In a Sunday-first week, a month starting on Sunday has c = 8+1 = 9 at this point.
         ' Setting it to 0 lets day 1 start in the first cell; any other start day keeps c+1,
         ' e.g. a Monday gives 3 and column 1.
-        If (wc = 0 And c = 9) Then c = 0
+        If (wc = DayOfWeek.Sunday And c = 9) Then c = 0
         ' Rows split the working area height evenly. With a height of 240 and six rows
         ' (ZohT=5), each row steps 35 pixels and each list is 33 high.
         gz = (Screen.PrimaryScreen.WorkingArea.Height / (ZohT + 1)) - 7
@@ -136,7 +136,7 @@ Public Class MonatX
                     lz(mt).Font = fnt
                     lz(mt).View = View.Details
                     ZZ = DateSerial(Jahr, Monat, mt)
-                    lz(mt).Columns(0).Text = mt & ", " & Mid(WeekdayNameB(Weekday(ZZ, 1)), 1, 2)
+                    lz(mt).Columns(0).Text = mt & ", " & Mid(WeekdayNameB(Weekday(ZZ, FirstDayOfWeek.Sunday)), 1, 2)
                     lz(mt).Columns(0).Width = lBreit - 15
                     lz(mt).Visible = True
 
@@ -198,7 +198,7 @@ Public Class MonatX
         Jahr = Year(Now)
 
         Monat = 10
-        wc = Weekday(DateSerial(Jahr, Monat, 1), 1)
+        wc = Weekday(DateSerial(Jahr, Monat, 1), FirstDayOfWeek.Sunday)
         tg = Day(DateAdd(DateInterval.Day, -1, DateSerial(Jahr, Monat + 1, 1)))
         fnt = New System.Drawing.Font("Tahoma", 5, FontStyle.Regular)
         For i = 0 To 4
@@ -215,7 +215,7 @@ Public Class MonatX
                     lNu(mt).Font = fnt
                     ' *** Dies ist die einzeile
                     ZZ = DateSerial(Jahr, Monat, mt)
-                    lNu(mt).Items.Add(Mid(WeekdayNameB(Weekday(ZZ, 1)), 1, 2) & ", " & mt)
+                    lNu(mt).Items.Add(Mid(WeekdayNameB(Weekday(ZZ, FirstDayOfWeek.Sunday)), 1, 2) & ", " & mt)
                     Me.Controls.Add(lNu(mt))
                 End If
             Next j
@@ -487,8 +487,7 @@ Public Class MonatX
         If Sprache = 1 Then
             b = MsgBox("Would you like delete this entry? " & tx, MsgBoxStyle.Question + MsgBoxStyle.YesNo, "Delete...")
         End If
-        ' 7 is the No answer of the Yes/No box.
-        If b = 7 Then Power = True : Exit Sub
+        If b = vbNo Then Power = True : Exit Sub
         Dim outlookApp As OutlookApplication
 
         outlookApp = New OutlookApplication()

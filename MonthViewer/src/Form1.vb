@@ -402,8 +402,7 @@ Public Class Form1
             antwort = MsgBox("Would you like delete this entry? " & cmText, vbQuestion + vbYesNo, "Delete...")
         End If
 
-        ' 7 is the No result of a Yes/No message box.
-        If antwort = 7 Then Exit Sub
+        If antwort = vbNo Then Exit Sub
         Err.Clear()
         Dim outlookApp As New OutlookApplication
         Dim r As Appointment
@@ -713,12 +712,12 @@ Public Class Form1
     End Sub
 
     Private Sub Form1_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles Me.Closing
-        ' Settings are saved first. Then message 16 (WM_CLOSE) is posted to any window of class
+        ' Settings are saved first. Then WM_CLOSE is posted to any window of class
         ' "PolApp Window"; FindWindow returns 0 when there is none.
         speichern()
         Dim X As Object
         X = FindWindow("PolApp Window", "")
-        If X <> 0 Then PostMessage(X, 16, 0, 0)
+        If X <> 0 Then PostMessage(X, WM_CLOSE, 0, 0)
     End Sub
 
     Private Sub C1FlexGrid1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles C1FlexGrid1.Click

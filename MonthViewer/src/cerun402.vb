@@ -106,12 +106,11 @@ Public Module cerun402
     End Sub
     Sub msgBeep(ByVal MB As Integer)
         Dim MBsound
-        ' The accepted values equal the MB_ICON constants, so the passed code is forwarded to
-        ' MessageBeep.
-        If MB = 16 Then MBsound = MB_ICONHAND
-        If MB = 32 Then MBsound = MB_ICONQUESTION
-        If MB = 48 Then MBsound = MB_ICONEXCLAMATION
-        If MB = 64 Then MBsound = MB_ICONASTERISK
+        ' Only the four MB_ICON codes are forwarded to MessageBeep.
+        If MB = MB_ICONHAND Then MBsound = MB_ICONHAND
+        If MB = MB_ICONQUESTION Then MBsound = MB_ICONQUESTION
+        If MB = MB_ICONEXCLAMATION Then MBsound = MB_ICONEXCLAMATION
+        If MB = MB_ICONASTERISK Then MBsound = MB_ICONASTERISK
         Dim lR = MessageBeep(MBsound)
     End Sub
     Public Function datei8(ByVal dateipfad)
