@@ -144,7 +144,7 @@ Module DT_Picker
         icc.dwICC = ICC_DATE_CLASSES
         ' Registers the date-picker and month-calendar window classes; CreateWindowEx with those
         ' class names depends on this running first.
-        Dim K As Boolean = InitCommonControlsEx(icc)
+        InitCommonControlsEx(icc)
         ' Stored before the search because isDTPicker compares every caption against this module
         ' field. The last call decides which panel later searches look for.
         pnlDateTimePickerText = pnlDTP_Text
@@ -229,7 +229,7 @@ Module DT_Picker
         Dim icc As InitCommonControlsExType
         icc.dwSize = Marshal.SizeOf(icc)
         icc.dwICC = ICC_DATE_CLASSES
-        Dim K As Boolean = InitCommonControlsEx(icc)
+        InitCommonControlsEx(icc)
         pnlDateTimePickerText = pnlDTP_Text
         Try
             Dim HWND_WIN As IntPtr = GetWindow(FormHandle, GW_CHILD)
@@ -303,11 +303,10 @@ Module DT_Picker
     ''' stored panel caption qualifies.
     ''' </summary>
     Private Function isDTPicker(ByVal h As IntPtr) As Boolean
-        Dim rtn_len As Integer
         Dim str_wintext As New System.Text.StringBuilder
         Dim win_text(250) As Char
         Dim tmp As String
-        rtn_len = GetWindowText(h, win_text, 250)
+        GetWindowText(h, win_text, 250)
         str_wintext.Append(win_text)
         tmp = str_wintext.ToString
 

@@ -232,9 +232,9 @@ Public Class Form1
         Label1.Top = ListView1.Height
         ' Buttons are placed right to left, each overlapping its neighbour by one pixel. With a
         ' 240 pixel form and 16 pixel buttons they land at 224, 209 and 194.
-        Button3.Left = CInt(Me.Width - Button3.Width) + plus
-        Button2.Left = CInt(Me.Width - Button3.Width - Button2.Width + 1) + plus
-        Button1.Left = CInt(Me.Width - Button3.Width - Button2.Width - Button1.Width + 2) + plus
+        Button3.Left = Me.Width - Button3.Width + plus
+        Button2.Left = Me.Width - Button3.Width - Button2.Width + 1 + plus
+        Button1.Left = Me.Width - Button3.Width - Button2.Width - Button1.Width + 2 + plus
         Button1.Top = Label1.Top
         Button2.Top = Label1.Top
         Button3.Top = Label1.Top
@@ -367,8 +367,6 @@ Public Class Form1
             r.Dispose()
             outlookApp.Dispose()
             r = Nothing
-            Dim typ As ItemType
-            typ = CType(0, ItemType)
             outlookApp = Nothing
         End If
     End Sub
@@ -411,8 +409,6 @@ Public Class Form1
         r.Dispose()
         outlookApp.Dispose()
         r = Nothing
-        Dim typ As ItemType
-        typ = CType(0, ItemType)
         outlookApp = Nothing
         ' A lookup or delete that failed leaves the row as it is.
         If Err.Number <> 0 Then Exit Sub
@@ -455,8 +451,6 @@ Public Class Form1
         outlookApp.Dispose()
         f.Dispose()
         r = Nothing
-        Dim typ As ItemType
-        typ = CType(0, ItemType)
         outlookApp = Nothing
     End Sub
 
@@ -628,7 +622,6 @@ Public Class Form1
 
             o = o + 1
             oid(o) = cat
-            catold = cat
         Next
         ' Sorting makes equal category strings adjacent, so the loop below adds each one only
         ' once. Index 0 is never filled, so the loop reads 1 to o.

@@ -29,7 +29,7 @@ Module Module1
         mouse(11)
         If mode = False Then anfang = 0 Else anfang = 1
         Dim app As New InTheHand.PocketOutlook.OutlookApplication
-        Dim TT, MX, D1, D2, D3, D5, D6, D8, DX, Z1, Z2, Z3, Z4, Z6, Z7, Z9, u2, d9 As Object
+        Dim TT, MX, D2, D5, D6, D8, Z1, Z2, Z3, Z4, Z6, Z7, Z9, u2, d9 As Object
 
 
         ' Last day of the month, taken as the day before the 1st of the next month. For Monat =
@@ -60,10 +60,6 @@ Module Module1
 
         Dim D7 As Object = "-1"
         Dim D4 As Object = "-1"
-        DX = DateSerial(Jahr, Monat, 1)
-
-        D1 = DateSerial(Jahr, Monat, TT)
-        D2 = D3
         ReDim itemc(5)
         ReDim termine(512, 7)
 
@@ -198,7 +194,7 @@ Module Module1
         mouse(11)
         anfang = 0
         Dim app As New InTheHand.PocketOutlook.OutlookApplication
-        Dim TT, MX, D1, D2, D3, D5, D6, D8, DX, Z1, Z2, Z3, Z4, Z5, Z6, Z7, Z8, Z9, u2, d9 As Object
+        Dim TT, MX, D2, D5, D6, D8, Z1, Z2, Z3, Z4, Z5, Z6, Z7, Z8, Z9, u2, d9 As Object
 
 
         TT = Day(DateAdd(DateInterval.Day, -1, DateSerial(Jahr, Monat + 1, 1)))
@@ -225,10 +221,6 @@ Module Module1
 
         Dim D7 As Object = "-1"
         Dim D4 As Object = "-1"
-        DX = DateSerial(Jahr, Monat, 1)
-
-        D1 = DateSerial(Jahr, Monat, TT)
-        D2 = D3
         Err.Clear()
         ReDim termine(512, 7)
         For Each myAppointment In Items

@@ -111,11 +111,10 @@ Public Module cerun402
         If MB = MB_ICONQUESTION Then MBsound = MB_ICONQUESTION
         If MB = MB_ICONEXCLAMATION Then MBsound = MB_ICONEXCLAMATION
         If MB = MB_ICONASTERISK Then MBsound = MB_ICONASTERISK
-        Dim lR = MessageBeep(MBsound)
+        MessageBeep(MBsound)
     End Sub
     Public Function datei8(ByVal dateipfad)
         On Error Resume Next
-        Dim lF
         Dim d
         d = datei12(dateipfad)
         Dim i = Len(datei3(dateipfad))
@@ -152,7 +151,6 @@ Public Module cerun402
     End Function
     Public Function verz12(ByVal dateipfad As String) As String
         On Error Resume Next
-        Dim f As String
         Dim lF, i
         ' Unlike datei12, this loop runs to the last character and keeps the trailing backslash:
         ' "\Dir\report.txt" gives "\Dir\".
@@ -200,9 +198,6 @@ Public Module cerun402
             y = "Web: www.vendor.example/en"
             s = "© 2004 vendor.example" & vbCrLf & "Author: Max Muster" & vbCrLf & "Berlin (Germany)" & vbCrLf & "Version: " & ver & vbCrLf & mailaddr & vbCrLf & y
         End If
-        Dim v1, v2
-        Dim pa As AssemblyName = New AssemblyName()
-        v2 = pa.Name
         MsgBox(s, MB_ICONEXCLAMATION)
     End Sub
     Public Sub Programminfo2()
@@ -288,15 +283,12 @@ Public Module cerun402
         Shellx("iexplore.exe", URL)
     End Sub
     Public Sub openMail(ByVal URL)
-        Dim lR
         URL = "mailto:" & URL
-        lR = CreateProcess("iexplore", URL, 0, 0, 0, 0, 0, 0, 0, 0)
+        CreateProcess("iexplore", URL, 0, 0, 0, 0, 0, 0, 0, 0)
     End Sub
     Public Function VersionOS() As Integer
         Dim OSMajor = Environment.OSVersion.Version.Major
         Dim OSMinor = Environment.OSVersion.Version.Minor
-        Dim OSRev = Environment.OSVersion.Version.Revision
-        Dim OSBuild = Environment.OSVersion.Version.Build
         VersionOS = 0
         If OSMajor = 3 And OSMinor = 0 Then VersionOS = 2002
         If OSMajor >= 4 And OSMinor >= 20 Then VersionOS = 2003
