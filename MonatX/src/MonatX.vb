@@ -15,7 +15,7 @@ Public Class MonatX
         InitializeComponent()
     End Sub
 
-    Private Sub Form1_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub MonatX_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' The font size is read before the grid is built, because createMonat calls schriftx
         ' with it.
         lesenSchrift()
@@ -370,7 +370,7 @@ Public Class MonatX
         createMonat()
     End Sub
 
-    Private Sub Form1_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Resize
+    Private Sub MonatX_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Resize
         If Power = True Then createMonat()
     End Sub
 
@@ -504,7 +504,7 @@ Public Class MonatX
         Power = True
     End Sub
 
-    Private Sub Form1_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles MyBase.MouseUp
+    Private Sub MonatX_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles MyBase.MouseUp
 
     End Sub
 

@@ -12,7 +12,7 @@ Partial Public Class Kalender
     Dim pStartDate_hWnd As IntPtr
 
     Private Declare Function FindWindow Lib "Coredll" Alias "FindWindowW" (ByVal lpClassName() As Char, ByVal lpWindowName() As Char) As IntPtr
-    Private Sub Form2_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub Kalender_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         If Sprache = 1 Then
             Label1.Text = "Calendar..."
         End If
