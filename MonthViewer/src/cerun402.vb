@@ -3,7 +3,6 @@ Imports System.Data
 Imports System
 Imports System.Runtime.InteropServices
 Imports System.IO
-Imports System.Reflection
 '#############################################################################################
 Public Module cerun402
     Public Power As Object
